@@ -18,19 +18,20 @@ Module FilesAndFolders
         Dim lsSubDirectory As String
         Dim lsFileName As String
 
+        lbError = False
+
         If AbDeleteSubDirectories = True Then
             For Each lsSubDirectory In Directory.GetDirectories(AsDirectoryName)
-                Call RecursiveDeleteDirectory(lsSubDirectory, True, AbDeleteFolders)
-                ' Directory.Delete without the recursive flag removes only an empty folder, so it
-                ' relies on the call above having emptied it. A file left inside makes it throw,
-                ' and this line is outside any Try.
-                If (AbDeleteFolders = True) Then Call Directory.Delete(lsSubDirectory)
+                Try
+                    Call RecursiveDeleteDirectory(lsSubDirectory, True, AbDeleteFolders)
+                    ' Directory.Delete without the recursive flag removes only an empty folder, so it
+                    ' relies on the call above having emptied it. A file left inside makes it throw.
+                    If (AbDeleteFolders = True) Then Call Directory.Delete(lsSubDirectory)
+                Catch ex As Exception
+                    lbError = True
+                End Try
             Next
         End If
-
-        ' This is set after the subfolder loop, so the result covers only files directly in this
-        ' folder.
-        lbError = False
 
         For Each lsFileName In Directory.GetFiles(AsDirectoryName)
             Dim lFileInfo As System.IO.FileInfo

@@ -75,7 +75,7 @@ Public Class Form1
             Dim Prompt As String = "Continuing will permanently delete all files from the SecureTemp folder."
             Dim Response As MsgBoxResult
             ' DefaultButton2 makes Cancel the default, so pressing Enter does not delete anything.
-            Response = MsgBox(Prompt, MsgBoxStyle.OkCancel + MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Delete files?")
+            Response = MsgBox(Prompt, MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Delete files?")
 
             If Response = vbOK Then            ' User chose OK.
                 'recursively delete the secure temp folder 

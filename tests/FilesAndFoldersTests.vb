@@ -37,6 +37,22 @@ Public Class FilesAndFoldersTests
         Assert.True(Directory.Exists(Path.Combine(root, "sub", "inner")))
     End Sub
 
+    ' An immutable file (chattr +i) is the locked file here: even root cannot delete it.
+    <Fact>
+    Public Sub RecursiveDeleteDirectoryGoesOnPastALockedFileAndReportsIt()
+        Dim Locked As String = Path.Combine(root, "locked", "in use.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(Locked))
+        File.WriteAllText(Locked, "")
+        Process.Start("chattr", "+i """ & Locked & """").WaitForExit()
+        Try
+            Assert.True(FilesAndFolders.RecursiveDeleteDirectory(root, True, True))
+            Assert.False(File.Exists(Path.Combine(root, "top.txt")))
+            Assert.False(Directory.Exists(Path.Combine(root, "sub")))
+        Finally
+            Process.Start("chattr", "-i """ & Locked & """").WaitForExit()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub GetFolderSizeCountsSubfoldersOnlyWhenAsked()
         Assert.Equal(350L, FilesAndFolders.GetFolderSize(root))
