@@ -113,7 +113,6 @@ Public Class Form1
 
         'Check if there are any commandline arguments
         If Environment.GetCommandLineArgs.Length > 0 Then
-            Dim cmdargs = Environment.GetCommandLineArgs
             Dim helptext As String = "Valid arguments are:" & vbCrLf & vbCrLf & _
                                      "-emptyfolder" & vbCrLf & _
                                      vbTab & "Empties the SecureTemp folder without interaction." & vbCrLf & vbCrLf & _
